@@ -4,6 +4,8 @@ Partial Class Form1
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then
+            g.ReleaseHdc(hdc)
+            g.Dispose()
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
